@@ -1,0 +1,33 @@
+Public Class clsBovine
+    Inherits clsEntity
+
+    Public Shared AsString As String = "clsBovine"
+    Public Shared ReadOnly Property AsStringClean As String
+        Get
+            ' "clsBovine" gives "Bovine".
+            Return AsString.Substring("cls".Length, AsString.Length - "cls".Length)
+        End Get
+    End Property
+    Public Overrides ReadOnly Property ClassName As String
+        Get
+            Return clsFloorBP.AsString
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Throws, so a bovine supplies no save content.
+    ''' </summary>
+    Public Overrides ReadOnly Property GetContentForFile As ArrayList
+        Get
+            Throw New NotImplementedException
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Shows a modal message box and waits until it is closed. Always returns True.
+    ''' </summary>
+    Public Function fncSay(bvLineToSay As String) As Boolean
+        MsgBox(bvLineToSay)
+        Return True
+    End Function
+End Class

@@ -1,0 +1,25 @@
+Public Class clsBovineBP
+    Inherits clsAnimalBP
+
+    Public Shared AsString As String = "clsBovineBP"
+    Public Shared ReadOnly Property AsStringClean As String
+        Get
+            ' "clsBovineBP" gives Substring(3, 6), which is "Bovine".
+            Return AsString.Substring("cls".Length, AsString.Length - "clsBP".Length)
+        End Get
+    End Property
+    Public Overrides ReadOnly Property ClassName As String
+        Get
+            Return AsString
+        End Get
+    End Property
+
+
+    ''' <summary>
+    ''' Throws, so no bovine can be created from this blueprint.
+    ''' </summary>
+    Public Overrides Function fncGetNewInstance() As clsEntity
+        Throw New NotImplementedException
+    End Function
+
+End Class
