@@ -14,6 +14,7 @@ Public Class frmMain
     Private BackBufferImageForForeground As Bitmap
     Private BackBufferGraphicForForeGround As Graphics
     Private Const cGuyWidth As Integer = 32
+    Private Const cTileSize As Integer = 32
     Private Const cGuyHeight As Integer = 32
     Private Const cMovementSpeed As Integer = 1
     ''' <summary>
@@ -560,7 +561,7 @@ Public Class frmMain
 
     End Sub
     Public Sub subDisplayInsolation()
-        lblInsolation.Text = "Insolation: " & Format(clsEntities.Singleton.fncGetInsolationAtDate(clsEntities.Singleton.DateOfGame), "0.00") & " (unit: kWh/m2/day)"
+        lblInsolation.Text = "Insolation: " & Format(clsEntities.Singleton.GetInsolation(clsEntities.Singleton.DateOfGame), "0.00") & " (unit: kWh/m2/day)"
     End Sub
     Public Sub subDisplaySeason()
         lblSeason.Text = "Season: " & clsEntities.Singleton.CurrentSeason.ToString
