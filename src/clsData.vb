@@ -118,7 +118,7 @@ Public Class clsData
             My.Computer.FileSystem.CreateDirectory(bvFullDirectoryOfFloorBlueprints)
         End If
         Dim lvArrayList As New ArrayList
-        For Each lvFilePath In My.Computer.FileSystem.GetFiles(bvFullDirectoryOfFloorBlueprints)
+        For Each lvFilePath In My.Computer.FileSystem.GetFiles(bvFullDirectoryOfFloorBlueprints).OrderBy(Function(lvPath) lvPath)
             If My.Computer.FileSystem.GetFileInfo(lvFilePath).Extension = cBlueprintFileExtension Then
                 lvArrayList.Add(fncLoadBlueprintsFromFile(lvFilePath))
             End If
@@ -191,6 +191,7 @@ Public Class clsData
     Public Shared Function fncLoadTileSetAndSplitAccordingToSchemaFile(bvFileName As String) As Dictionary(Of String, ArrayList)
 
         Dim lvImagePath As String = My.Application.Info.DirectoryPath & "\Blueprints\StaticTiles\" & bvFileName & "\" & bvFileName & cPNG_Extension
+        lvImagePath = lvImagePath.Replace("\"c, IO.Path.DirectorySeparatorChar)
         If My.Computer.FileSystem.FileExists(lvImagePath) = False Then
             ' Callers must handle Nothing when the tileset image is absent.
             Return Nothing
@@ -274,7 +275,7 @@ Public Class clsData
         ' CopyFile does not overwrite, so importing under an existing tileset name throws here.
         My.Computer.FileSystem.CopyFile(bvPath, lvImagePath)
 
-        Dim lvImageHolder As System.Drawing.Bitmap = System.Drawing.Bitmap.FromFile(lvImagePath)
+        Dim lvImageHolder As System.Drawing.Bitmap = System.Drawing.Bitmap.FromFile(lvImagePath.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
         ' The division yields a Double that is rounded on assignment to Integer. Image sizes that
         ' are whole multiples of 32 divide exactly.
@@ -324,7 +325,7 @@ Public Class clsData
         Dim lvContent() As String
 
         Dim lvCreateNewFile As String = ""
-        If My.Computer.FileSystem.FileExists(lvFilePath) = False Then
+        If My.Computer.FileSystem.FileExists(lvFilePath.Replace("\"c, IO.Path.DirectorySeparatorChar)) = False Then
             ' Writes a default table of twelve lines, one per month number 1 to 12, with "|"
             ' rather than "=" between key and value.
             lvCreateNewFile = "1|0.95" & Environment.NewLine & "2|1.48" & Environment.NewLine & "3|2.54" & Environment.NewLine & "4|4" & Environment.NewLine & "5|5.39" & Environment.NewLine & "6|6.2" & Environment.NewLine & "7|6.01" & Environment.NewLine & "8|5.26" & Environment.NewLine & "9|3.99" & Environment.NewLine & "10|2.41" & Environment.NewLine & "11|1.06" & Environment.NewLine & "12|0.73"
@@ -361,7 +362,7 @@ Public Class clsData
     ''' a fresh file is "1". Non-numeric content makes CInt throw.
     ''' </summary>
     Private Shared Function fncGetID(bvFullPath As String) As String
-        If My.Computer.FileSystem.FileExists(bvFullPath) = False Then
+        If My.Computer.FileSystem.FileExists(bvFullPath.Replace("\"c, IO.Path.DirectorySeparatorChar)) = False Then
             My.Computer.FileSystem.WriteAllText(bvFullPath, "0", False, msEncoding)
         End If
 

@@ -279,7 +279,7 @@ Public Class clsEntities
             My.Computer.FileSystem.CreateDirectory("Blueprints\StaticTiles")
         End If
         For Each rFolderAddress In My.Computer.FileSystem.GetDirectories("Blueprints\StaticTiles")
-            Dim rTileSetName As String = rFolderAddress.Substring(rFolderAddress.LastIndexOf("\") + 1)
+            Dim rTileSetName As String = rFolderAddress.Substring(rFolderAddress.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
             subLoadBitmapAndItsStaticEntityBP(rTileSetName)
         Next
     End Sub

@@ -190,7 +190,7 @@ Public Class frmMain
                 If gGuyVerticalTileLocation = 0 Then
 
                     Exit Sub
-                ElseIf clsEntities.Singleton.Map(gGuyHorizontalTileLocation, gGuyVerticalTileLocation - 1).fncIsBlocked Then
+                ElseIf Not clsEntities.Singleton.Map(gGuyHorizontalTileLocation, gGuyVerticalTileLocation - 1).fncIsBlocked Then
                     gFirstVerticalTileSlotShown -= 1
                     e.Handled = True
                 End If
@@ -201,7 +201,7 @@ Public Class frmMain
                 If gGuyVerticalTileLocation = 49 Then
 
                     Exit Sub
-                ElseIf clsEntities.Singleton.Map(gGuyHorizontalTileLocation, gGuyVerticalTileLocation + 1).fncIsBlocked Then
+                ElseIf Not clsEntities.Singleton.Map(gGuyHorizontalTileLocation, gGuyVerticalTileLocation + 1).fncIsBlocked Then
                     gFirstVerticalTileSlotShown += 1
                     e.Handled = True
                 End If
@@ -212,7 +212,7 @@ Public Class frmMain
 
                     Exit Sub
                 Else
-                    If clsEntities.Singleton.Map(gGuyHorizontalTileLocation - 1, gGuyVerticalTileLocation).fncIsBlocked Then
+                    If Not clsEntities.Singleton.Map(gGuyHorizontalTileLocation - 1, gGuyVerticalTileLocation).fncIsBlocked Then
                         gFirstHorizontalTileSlotShown -= 1
                         e.Handled = True
                     End If
@@ -223,7 +223,7 @@ Public Class frmMain
                 If gGuyHorizontalTileLocation = 49 Then
 
                     Exit Sub
-                ElseIf clsEntities.Singleton.Map(gGuyHorizontalTileLocation + 1, gGuyVerticalTileLocation).fncIsBlocked Then
+                ElseIf Not clsEntities.Singleton.Map(gGuyHorizontalTileLocation + 1, gGuyVerticalTileLocation).fncIsBlocked Then
                     gFirstHorizontalTileSlotShown += 1
                     e.Handled = True
                 End If
