@@ -27,10 +27,7 @@ Public Class clsMapSlot
     End Property
     Public ReadOnly Property TopMostFloorInstance As clsFloor
         Get
-            If _ListOfFloors.Count = 0 Then
-                Return Nothing
-            End If
-            Return _ListOfFloors(_ListOfFloors.Count - 1)
+            Return _ListOfFloors.LastOrDefault()
         End Get
     End Property
 

@@ -60,8 +60,8 @@ Friend Module TestProgram
 
     ''' <summary>
     ''' Runs bvAction and answers each modal box it opens: the box's text field, when it has one,
-    ''' takes the next answer (Nothing keeps its text), then its accept button is pressed, or it is
-    ''' closed. Returns the boxes seen.
+    ''' takes the next answer (Nothing keeps its text); from the next tick on its accept button is
+    ''' pressed, or it is closed. Returns the boxes seen.
     ''' </summary>
     Function Answering(bvAction As Action, ParamArray bvAnswers() As String) As List(Of Form)
         Dim rSeen As New List(Of Form)
