@@ -296,6 +296,7 @@ Public Class frmMapEditor
         Dim PosY As Integer = 1
 
         Me.pcbDynamicTiles.BackgroundImage = New Bitmap(pcbDynamicTiles.Width, pcbDynamicTiles.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+        ReDim gDynamicTileSchema(99, 99)
 
         For Each item As clsEntityBP In clsEntities.Singleton.Collection_DynamicEntityBP.Values
             PosX += 1
@@ -326,9 +327,10 @@ Public Class frmMapEditor
         Dim PosX As Integer = 0
         Dim PosY As Integer = 1
 
-        ' The background is replaced before the early exit, so the palette is blank when no tile
-        ' set is selected.
+        ' The background and the schema are cleared before the early exit, so the palette is blank,
+        ' with no tile under the mouse, when no tile set is selected.
         Me.pcbStaticTiles.BackgroundImage = New Bitmap(pcbStaticTiles.Width, pcbStaticTiles.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+        ReDim gStaticTileSchema(99, 99)
 
         If gTileSetName Is Nothing Then Exit Sub
 

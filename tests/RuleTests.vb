@@ -150,6 +150,22 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub EmptyPaletteCellOfASmallerTilesetSelectsNoTile()
+        ClearFiles()
+        Start()
+        ImportSixColours()
+        Using rPicture As New Bitmap(64, 32)
+            rPicture.Save("two.png", Imaging.ImageFormat.Png)
+        End Using
+        clsEntities.Singleton.subImportNewTiles(Path.GetFullPath("two.png"), "two")
+        Editor.subInitiateCombobox()
+        Editor.cmbTileSetName.SelectedItem = "two"
+
+        ClickPalette(Editor.pcbStaticTiles, 3)
+        Assert.Null(Editor.gTileThatIsClicked)
+    End Sub
+
+    <Fact>
     Public Sub MapHoldsSlots0To49AndNothingOutside()
         Dim rMap As New clsMap
         rMap.subInitiate(Nothing)
