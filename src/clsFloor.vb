@@ -109,8 +109,8 @@ Public Class clsFloor
     End Function
     Public Function CompareTo(obj As Object) As Integer Implements IComparable.CompareTo
         Dim tObjectFloor As clsFloor = CType(obj, clsFloor)
-        ' Compares ID strings, not numbers. For example, "10" sorts before "9".
-        Return Me.ID.CompareTo(tObjectFloor.ID)
+        ' Compares the IDs as numbers, so "9" sorts before "10".
+        Return CInt(Me.ID).CompareTo(CInt(tObjectFloor.ID))
     End Function
     Public Function fncIsConnectedTo(bvBlueprintIDOfOther As String) As Boolean
         ' A floor with no collection is never connected.

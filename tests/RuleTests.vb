@@ -150,6 +150,22 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub DeletingTheTopFloorKeepsTheOthersInTheirNumericIDOrder()
+        ClearFiles()
+        Start()
+        ImportSixColours()
+        File.WriteAllText("Save/ID.ctr", "8")
+        For rTile = 1 To 3
+            ClickPalette(Editor.pcbStaticTiles, rTile)
+            ClickSlot(15, 15)
+        Next
+
+        ClickSlot(15, 15, MouseButtons.Right)
+        Assert.Equal({"9", "10"}, clsEntities.Singleton.Map(15, 15).ListOfFloors.Select(Function(f) f.ID))
+        Assert.Equal(Color.Lime.ToArgb, ViewColour(15, 15))
+    End Sub
+
+    <Fact>
     Public Sub EmptyPaletteCellOfASmallerTilesetSelectsNoTile()
         ClearFiles()
         Start()
