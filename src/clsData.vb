@@ -1,6 +1,6 @@
 ''' <summary>
-''' Shared helpers for saving and loading. Some paths are relative and resolve against the current
-''' working directory; others are built from the application folder.
+''' Shared helpers for saving and loading. Every path is built from the application folder, whatever
+''' the working directory.
 ''' </summary>
 Public Class clsData
     'Contains helper functions to save/load Data
@@ -312,8 +312,7 @@ Public Class clsData
     End Sub
 
     Public Shared Function fncLoadInsolation() As Dictionary(Of Integer, Single)
-        ' Relative path, resolved against the current working directory.
-        Dim lvFilePath = cBlueprintsInsolation
+        Dim lvFilePath = My.Application.Info.DirectoryPath & "\" & cBlueprintsInsolation
 
         Dim lvReturnDic As New Dictionary(Of Integer, Single)
         '-------
@@ -350,11 +349,11 @@ Public Class clsData
 #End Region
 
     Public Shared Function GetNewEntityID() As String
-        Return fncGetID(cInstanceIDCounterFile)
+        Return fncGetID(My.Application.Info.DirectoryPath & "\" & cInstanceIDCounterFile)
     End Function
 
     Public Shared Function GetNewDynamicFloorBPID() As String
-        Return fncGetID(cBlueprintsIDCounterFile)
+        Return fncGetID(My.Application.Info.DirectoryPath & "\" & cBlueprintsIDCounterFile)
     End Function
 
     ''' <summary>
@@ -393,9 +392,7 @@ Public Class clsData
         For Each lvPair As clsKeyValuePair In brKeyValuePair
             lvContent = lvContent & lvPair.Key & "=" & lvPair.Value & Environment.NewLine
         Next
-        ' This path is relative, while fncLoadAllFloorInstances reads from the application folder.
-        ' The two match only when the working directory is that folder.
-        My.Computer.FileSystem.WriteAllText(cSaveFloor & "\" & lvName & cFloorFileExtension, lvContent, False, msEncoding)
+        My.Computer.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\" & cSaveFloor & "\" & lvName & cFloorFileExtension, lvContent, False, msEncoding)
         Return True
 
     End Function
@@ -421,13 +418,13 @@ Public Class clsData
             ' holds only EntityA ID|type|EntityB ID. An empty list writes no connection lines.
             lvContent = lvContent & FileValues.Connection & lvCounter & "=" & lvConnection.EntityA.ID & "|" & lvConnection.ConnectionType.ToString & "|" & lvConnection.EntityB.ID & Environment.NewLine
         Next
-        My.Computer.FileSystem.WriteAllText(cSaveEntities & "\" & lvName & cEntityFileExtension, lvContent, False, msEncoding)
+        My.Computer.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\" & cSaveEntities & "\" & lvName & cEntityFileExtension, lvContent, False, msEncoding)
         Return True
 
     End Function
 
     Public Shared Function fncDefineFloor(bvID As String, bvName As String, bvTags As ArrayList) As Boolean
-        Dim lvPath As String = "Blueprints\StaticTiles\" & bvName & "\" & bvName & cSchematFileExtension
+        Dim lvPath As String = My.Application.Info.DirectoryPath & "\Blueprints\StaticTiles\" & bvName & "\" & bvName & cSchematFileExtension
 
         'Load file
         Dim lvContent() = System.IO.File.ReadAllLines(lvPath)
@@ -464,12 +461,12 @@ Public Class clsData
     Public Shared Function subSaveDynamicEntityBPToFile(bvEntityBP As clsEntityBP) As String
         ' Produces names such as "00042_DynamicBP.bpt" for ID 42. The ID must convert to an
         ' Integer.
-        Dim lvFullPathOfBlueprint As String = "Blueprints\DynamicTiles\" & Format(CInt(bvEntityBP.ID), cIDStyle) & "_DynamicBP.bpt"
+        Dim lvFullPathOfBlueprint As String = My.Application.Info.DirectoryPath & "\Blueprints\DynamicTiles\" & Format(CInt(bvEntityBP.ID), cIDStyle) & "_DynamicBP.bpt"
         Return subSaveStaticOrDynamicEntityBPToFile(bvEntityBP.ClassNameClean, bvEntityBP, lvFullPathOfBlueprint)
     End Function
 
     Public Shared Function subSaveStaticEntityBPToFile(ByVal bvClassification As String, ByVal bvEntityBP As clsEntityBP, ByVal bvTileSetName As String) As String
-        Dim lvFullPathOfBlueprint As String = "Blueprints\StaticTiles\" & bvTileSetName & "\" & Format(CInt(bvEntityBP.ID), cIDStyle) & "_" & bvTileSetName & cBlueprintFileExtension
+        Dim lvFullPathOfBlueprint As String = My.Application.Info.DirectoryPath & "\Blueprints\StaticTiles\" & bvTileSetName & "\" & Format(CInt(bvEntityBP.ID), cIDStyle) & "_" & bvTileSetName & cBlueprintFileExtension
         Return subSaveStaticOrDynamicEntityBPToFile(bvClassification, bvEntityBP, lvFullPathOfBlueprint)
     End Function
 
@@ -495,7 +492,7 @@ Public Class clsData
     ''' </summary>
     Public Shared Function subSaveStaticEntityBPToFile(ByVal bvID As String, ByVal bvClassification As String, ByVal bvFilenamesAndIDs As ArrayList, ByVal bvTileSetName As String) As String
 
-        Dim lvFullPathOfBlueprint As String = "Blueprints\StaticTiles\" & bvTileSetName & "\" & Format(CInt(bvID), cIDStyle) & "_" & bvTileSetName & cBlueprintFileExtension
+        Dim lvFullPathOfBlueprint As String = My.Application.Info.DirectoryPath & "\Blueprints\StaticTiles\" & bvTileSetName & "\" & Format(CInt(bvID), cIDStyle) & "_" & bvTileSetName & cBlueprintFileExtension
         Return subSaveStaticOrDynamicEntityBPToFile(bvID, bvClassification, bvFilenamesAndIDs, lvFullPathOfBlueprint)
     End Function
 
@@ -531,11 +528,11 @@ Public Class clsData
 
     Public Shared Sub subDeleteFloor(ByVal bvFloorID As String)
         ' DeleteFile throws if the file does not exist.
-        My.Computer.FileSystem.DeleteFile(cSaveFloor & "\" & bvFloorID & cFloorFileExtension)
+        My.Computer.FileSystem.DeleteFile(My.Application.Info.DirectoryPath & "\" & cSaveFloor & "\" & bvFloorID & cFloorFileExtension)
     End Sub
 
     Public Shared Sub SubDeleteEntity(ByVal bvEntityID As String)
-        My.Computer.FileSystem.DeleteFile(cSaveEntities & "\" & bvEntityID & cEntityFileExtension)
+        My.Computer.FileSystem.DeleteFile(My.Application.Info.DirectoryPath & "\" & cSaveEntities & "\" & bvEntityID & cEntityFileExtension)
     End Sub
 
     Public Shared Function fncWriteStartOfBlueprintFileContent(ByVal bvID As String, ByVal bvName As String, ByVal bvClassification As String) As String

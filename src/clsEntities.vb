@@ -123,7 +123,9 @@ Public Class clsEntities
     Public ReadOnly Property GetStaticEntityBP(bvTileSetName As String, bvID As String) As clsEntityBP
         Get
             Dim rReturn As clsEntityBP = Nothing
-            rReturn = _Collection_StaticEntityBP(bvTileSetName)(bvID)
+            Dim rTileSet As Dictionary(Of String, clsEntityBP) = Nothing
+            ' Returns Nothing for an unknown tile set or ID, as GetDynamicEntityBP does.
+            If _Collection_StaticEntityBP.TryGetValue(bvTileSetName, rTileSet) Then rTileSet.TryGetValue(bvID, rReturn)
             Return rReturn
         End Get
     End Property
@@ -273,12 +275,13 @@ Public Class clsEntities
         Return rReturnCollectionOfSprites
     End Function
     Public Sub subLoadStaticEntityBPFromAllFolders()
-        ' The path is relative to the working directory. Each subfolder name is used as a tile set
-        ' name.
-        If My.Computer.FileSystem.DirectoryExists("Blueprints\StaticTiles") = False Then
-            My.Computer.FileSystem.CreateDirectory("Blueprints\StaticTiles")
+        ' The folder is the application folder's, as in clsData. Each subfolder name is used as a
+        ' tile set name.
+        Dim rStaticTilesFolder As String = My.Application.Info.DirectoryPath & "\" & clsData.cBlueprintsStaticTiles
+        If My.Computer.FileSystem.DirectoryExists(rStaticTilesFolder) = False Then
+            My.Computer.FileSystem.CreateDirectory(rStaticTilesFolder)
         End If
-        For Each rFolderAddress In My.Computer.FileSystem.GetDirectories("Blueprints\StaticTiles")
+        For Each rFolderAddress In My.Computer.FileSystem.GetDirectories(rStaticTilesFolder)
             Dim rTileSetName As String = rFolderAddress.Substring(rFolderAddress.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
             subLoadBitmapAndItsStaticEntityBP(rTileSetName)
         Next

@@ -123,8 +123,17 @@ Public Class JobTests
 
     <Fact>
     Public Sub ReloadBringsBackWhatWasSaved()
-        PlaceGrassOnFloor()
-        Start()
+        ' Started in another working directory, the program keeps its files beside Main.exe all the
+        ' same; a floor whose tileset is gone is skipped with a message.
+        WorkingDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Try
+            PlaceGrassOnFloor()
+            File.WriteAllLines(Path.Combine(ProgramFolder, "Save/Floor/9.flr"), {"ID=9", "BlueprintsTypeOrTileSetName=gone", "BlueprintID=1", "MapSlotX=16", "MapSlotY=15", "MapSlotOrder=1"})
+            Assert.Single(Answering(Sub() Start()))
+        Finally
+            WorkingDirectory = Nothing
+        End Try
+        Assert.Equal(0, clsEntities.Singleton.Map(16, 15).GetFloorsCount)
 
         Assert.Equal({"six"}, clsEntities.Singleton.GetAllTileSetNames.Cast(Of String))
         Assert.Equal(4, clsEntities.Singleton.GetDynamicEntityBP("1").CollectionOfSprites.List.Count)

@@ -20,20 +20,34 @@ Friend Module TestProgram
     End Property
 
     ''' <summary>
-    ''' Points the program's folder at Main.exe's folder, as when Main.exe runs, and makes it the
+    ''' The working directory the program is started in; Nothing is Main.exe's folder.
+    ''' </summary>
+    Public WorkingDirectory As String
+
+    ''' <summary>
+    ''' Main.exe's folder, where the program keeps its files.
+    ''' </summary>
+    Public ReadOnly Property ProgramFolder As String
+        Get
+            Return Path.GetDirectoryName(GetType(clsEntities).Assembly.Location)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Points the program's folder at Main.exe's folder, as when Main.exe runs, and sets the
     ''' working directory. Under a test host My.Application.Info would name the host's folder.
     ''' </summary>
     Private Sub UseProgramFolder()
         Dim rMain As Assembly = GetType(clsEntities).Assembly
         Dim rApplication As Object = rMain.GetType("Main.My.MyProject").GetProperty("Application", cAny).GetValue(Nothing)
         GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", cAny).SetValue(rApplication, New ApplicationServices.AssemblyInfo(rMain))
-        Environment.CurrentDirectory = Path.GetDirectoryName(rMain.Location)
+        Environment.CurrentDirectory = If(WorkingDirectory, ProgramFolder)
     End Sub
 
     Sub ClearFiles()
         UseProgramFolder()
         For Each rFolder In {"Blueprints", "Save"}
-            If Directory.Exists(rFolder) Then Directory.Delete(rFolder, True)
+            If Directory.Exists(Path.Combine(ProgramFolder, rFolder)) Then Directory.Delete(Path.Combine(ProgramFolder, rFolder), True)
         Next
     End Sub
 
