@@ -462,6 +462,8 @@ Public Class clsEntities
     End Sub
     Public Sub subDeleteEntity(bvEntity As clsEntity)
         clsData.SubDeleteEntity(bvEntity.ID)
+        ' Unhooks the daily update, so a deleted grass neither grows nor saves itself again.
+        bvEntity.EngineMain = Nothing
         subRemoveEntityFromCollection(bvEntity, False)
     End Sub
 

@@ -68,19 +68,24 @@ Public Class clsGrass
     End Property
 
     ''' <summary>
-    ''' Runs only after EngineMain is assigned in subInitateForNew or subInitateForLoad.
+    ''' Runs only after EngineMain is assigned in subInitateForNew or subInitateForLoad. The new
+    ''' height is saved at once, so it comes back at the next start; a grass whose floor did not
+    ''' load has no connection to write, and its file is left as it is.
     ''' </summary>
     Private Sub subDailyUpdate() Handles EngineMain.DailyUpdate
         _HeightInMilimeters += Blueprint.GrowthOfTheDay
+        If PhysicalConnectionCollection IsNot Nothing Then subSave()
     End Sub
 
     ''' <summary>
-    ''' Reads only "ID". Height starts at 0, and connection keys in the values are not queued.
+    ''' Reads "ID" and "Height". The grass is connected to bvEntityToPlaceOn, so connection keys in
+    ''' the values are not queued.
     ''' </summary>
     Public Overloads Shared Function fncCreateNewBasedOnLoadedFileValues(bvValuesFromFile As Dictionary(Of String, String), bvGrassBP As clsGrassBP, bvEntityToPlaceOn As clsEntity) As clsGrass
         Dim rReturnValue As New clsGrass
         Dim mID As String = bvValuesFromFile("ID")
         rReturnValue.subInitateForNew(bvGrassBP, mID, bvEntityToPlaceOn)
+        rReturnValue._HeightInMilimeters = CSng(bvValuesFromFile("Height"))
         Return rReturnValue
     End Function
     Public Overrides Sub subInitateForNew(bvEntityBP As clsEntityBP, bvID As String, bvEntityToPlaceOn As clsEntity)

@@ -103,7 +103,11 @@ Public Class JobTests
         Assert.Equal("Season: " & clsEntities.Singleton.CurrentSeason, rMain.lblSeason.Text)
         Assert.Contains(Format(clsEntities.Singleton.GetTodaysInsolation, "0.00"), rMain.lblInsolation.Text)
         ' Even at the least sun 31 days grow more than the 10 mm of a seedling.
-        Assert.Contains(ViewColour(15, 15), {Color.Blue.ToArgb, Color.Yellow.ToArgb, Color.Magenta.ToArgb})
+        Dim rGrown As Integer = ViewColour(15, 15)
+        Assert.Contains(rGrown, {Color.Blue.ToArgb, Color.Yellow.ToArgb, Color.Magenta.ToArgb})
+        ' The grass keeps its height after a restart.
+        Start()
+        Assert.Equal(rGrown, ViewColour(15, 15))
     End Sub
 
     <Fact>
@@ -111,6 +115,10 @@ Public Class JobTests
         PlaceGrassOnFloor()
 
         ClickSlot(15, 15, MouseButtons.Right)
+        Assert.Empty(Directory.GetFiles("Save/Entities"))
+        ' The next day does not save the deleted grass again.
+        clsEntities.Singleton.subAddDaysToDate(1)
+        clsEngine.Singleton.fncUpdate()
         Assert.Empty(Directory.GetFiles("Save/Entities"))
         Assert.True(File.Exists("Save/Floor/1.flr"))
         Assert.Equal(Color.Red.ToArgb, ViewColour(15, 15))
