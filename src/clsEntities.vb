@@ -470,7 +470,6 @@ Public Class clsEntities
     '-----------------Methods, Internal, Collections---------------------------
     '--------------------------------------------------------------------------
     Public Sub subAddImage(ByRef brDynamicBlueprint As clsEntityBP, ByRef brStaticBlueprintToAdd As clsEntityBP)
-        Debugger.Break()
         brDynamicBlueprint.subAddImage(brStaticBlueprintToAdd.GetStaticSprite, Nothing)
     End Sub
     Private Sub subAddEntityBPToCollection(bvEntityBlueprint As clsEntityBP, bvIsStatic As Boolean)

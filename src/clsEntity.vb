@@ -55,7 +55,7 @@ Public MustInherit Class clsEntity
         Get
             Dim rReturnValues As New ArrayList
             rReturnValues.Add(New clsKeyValuePair("ID", ID))
-            rReturnValues.Add(New clsKeyValuePair("Classification", clsGrass.AsStringClean))
+            rReturnValues.Add(New clsKeyValuePair("Classification", ClassNameClean))
             ' The "Dynamic" marker must match the check in subInitateForLoad. That check decides
             ' whether the blueprint is looked up by ID alone or by tile set name plus ID.
             If Blueprint.IsDynamic = True Then

@@ -14,7 +14,7 @@ Public Class clsFloor
     End Property
     Public Overrides ReadOnly Property ClassName As String
         Get
-            Return clsFloorBP.AsString
+            Return AsString
         End Get
     End Property
     Public ReadOnly Property Blueprint As clsFloorBP

@@ -10,7 +10,7 @@ Public Class clsHuman
     End Property
     Public Overrides ReadOnly Property ClassName As String
         Get
-            Return clsFloorBP.AsString
+            Return AsString
         End Get
     End Property
 
