@@ -246,6 +246,7 @@ Public Class clsData
             lvReturnDic.Add(lvID, lvList)
         End While
         lvStream.Close()
+        lvImageHolder.Dispose()
 
         Return lvReturnDic
     End Function
@@ -277,10 +278,10 @@ Public Class clsData
 
         Dim lvImageHolder As System.Drawing.Bitmap = System.Drawing.Bitmap.FromFile(lvImagePath.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
-        ' The division yields a Double that is rounded on assignment to Integer. Image sizes that
-        ' are whole multiples of 32 divide exactly.
-        Dim lvIntX As Integer = lvImageHolder.Width / cTileWidthInPixels
-        Dim lvIntY As Integer = lvImageHolder.Height / cTileHightInPixels
+        ' Whole tiles only: a part-tile column or row at the edge is left out.
+        Dim lvIntX As Integer = lvImageHolder.Width \ cTileWidthInPixels
+        Dim lvIntY As Integer = lvImageHolder.Height \ cTileHightInPixels
+        lvImageHolder.Dispose()
 
         Dim lvSchema As String = ""
         Dim lvIDcounter As Integer = 0

@@ -63,13 +63,13 @@ Public Class clsEngine
         Static iMonthOfYear As Integer = 0
         Dim iCurrentMonthOfYear As Integer
         ' Holds the wall-clock second, so giTicks counts ticks per second; when the second changes
-        ' the count is shown and restarted.
+        ' the count is shown and restarted at 1, counting this tick.
         iCurrentMonthOfYear = Now.Second
 
         If iMonthOfYear <> iCurrentMonthOfYear Then
             iMonthOfYear = iCurrentMonthOfYear
             clsUserInterface.Singleton.gMainForm.subDisplayFrameRate(giTicks)
-            giTicks = 0
+            giTicks = 1
             Return
         End If
 

@@ -441,9 +441,9 @@ Public Class clsEntities
         If bvNewTilesetName = "" Then
             Return
         End If
-        ' Only tile sets that have at least one static blueprint appear here. The name comparison
-        ' is case-sensitive.
-        For Each rTileSetName As String In GetAllTileSetNames
+        ' Every tile set whose picture is loaded counts, with or without blueprints. The name
+        ' comparison is case-sensitive.
+        For Each rTileSetName As String In _Collection_Sprites.Keys
             If rTileSetName = bvNewTilesetName Then
                 MsgBox("There is already a tileset with that name")
                 Return

@@ -87,17 +87,13 @@ Public Class frmMain
     End Sub
 
     Private Sub pcbScreen1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pcbScreen1.MouseMove
-        ' Routed through the click handler as well, so holding a button while moving keeps drawing
-        ' or deleting. It runs before the hovered slot is updated below.
-        Call subMouseClick(e)
         ' Screen slot under the cursor, with the label margin counted as 0. For example, e.Y = 3 *
         ' cTileSize + 5 gives 3. The +1 -1 cancels out.
         gHorizontalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.Y / cTileSize) + 1 - 1)
         gVerticalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.X / cTileSize) + 1 - 1)
-        ' Index 0 is the label margin, not a map slot. Leaving here keeps the previously hovered
-        ' slot.
+        ' Index 0 is the label margin, not a map slot, so no slot is hovered there.
         If gHorizontalNumberOfTileThatMouseIsHooveringOver <= 0 OrElse gVerticalNumberOfTileThatMouseIsHooveringOver <= 0 Then
-
+            gTileThatMouseIsHooveringOver = Nothing
             Exit Sub
         End If
         ' Pixel values are shifted by one tile so they are relative to the map area rather than
@@ -114,6 +110,9 @@ Public Class frmMain
             Me.Text = "No tile selected"
 
         End If
+        ' Routed through the click handler as well, so holding a button while moving keeps drawing
+        ' or deleting, on the slot now under the cursor.
+        Call subMouseClick(e)
 
     End Sub
 
@@ -591,6 +590,8 @@ Public Class frmMain
             Case -1
 
                 lblTutorial.Visible = False
+                ' Stage 1 turned import off; it is back on once the tutorial is hidden.
+                tsmiImportTileset.Enabled = True
                 lblFrameRate.Visible = True
                 lblUseWASD.Visible = True
                 lblMouseLocation.Visible = True
@@ -641,6 +642,7 @@ Public Class frmMain
             ' Loads the whole file to test it. Any load failure, or a metafile that cannot be cast
             ' to Bitmap, counts as not an image.
             Dim Bitmap As Bitmap = CType(Image.FromFile(bvPath), Bitmap)
+            Bitmap.Dispose()
 
             Return True
         Catch ex As Exception

@@ -47,8 +47,10 @@ Public Class frmMapEditor
 
 #Region " Initiating and closing the form "
     Private Sub frmMapEditor_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Closing is cancelled and the form is only hidden, so this instance stays alive. Its
-        ' selection, tile set and drawn palettes are still there when it is shown again.
+        ' A user's close is cancelled and the form is only hidden, so this instance stays alive. Its
+        ' selection, tile set and drawn palettes are still there when it is shown again. Any other
+        ' close, such as the program's exit or a shutdown, goes ahead.
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         e.Cancel = True
         Me.Hide()
     End Sub
@@ -295,6 +297,7 @@ Public Class frmMapEditor
         ' PosX starts at 0 because it is incremented before use. PosY is already 1-based.
         Dim PosY As Integer = 1
 
+        Me.pcbDynamicTiles.BackgroundImage?.Dispose()
         Me.pcbDynamicTiles.BackgroundImage = New Bitmap(pcbDynamicTiles.Width, pcbDynamicTiles.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         ReDim gDynamicTileSchema(99, 99)
 
@@ -319,6 +322,7 @@ Public Class frmMapEditor
             bvbmp = item.GetStaticSprite.Image
             Dim gTempGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Me.pcbDynamicTiles.BackgroundImage)
             gTempGraphics.DrawImage(bvbmp, bvX, bvY)
+            gTempGraphics.Dispose()
         Next
 
         pcbDynamicTiles.Refresh()
@@ -329,6 +333,7 @@ Public Class frmMapEditor
 
         ' The background and the schema are cleared before the early exit, so the palette is blank,
         ' with no tile under the mouse, when no tile set is selected.
+        Me.pcbStaticTiles.BackgroundImage?.Dispose()
         Me.pcbStaticTiles.BackgroundImage = New Bitmap(pcbStaticTiles.Width, pcbStaticTiles.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         ReDim gStaticTileSchema(99, 99)
 
@@ -369,6 +374,7 @@ Public Class frmMapEditor
 
             Dim gTempGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Me.pcbStaticTiles.BackgroundImage)
             gTempGraphics.DrawImage(bvbmp, bvX, bvY)
+            gTempGraphics.Dispose()
 
             Dim gPen As Pen = gPenForUndefinedTile
             Dim gOffset As Int32 = -1
@@ -376,6 +382,7 @@ Public Class frmMapEditor
             ' The size is 32 - 1 = 31 because DrawRectangle covers width + 1 pixels. This keeps
             ' the 1-pixel outline inside its own 32-pixel cell.
             gTempGraphics2.DrawRectangle(gPen, (PosX - 1) * cMaxAmountOfTilesToDrawVertically, (PosY - 1) * cMaxAmountOfTilesToDrawVertically, cMaxAmountOfTilesToDrawVertically + gOffset, cMaxAmountOfTilesToDrawVertically + gOffset)
+            gTempGraphics2.Dispose()
 
         Next
 
@@ -391,9 +398,11 @@ Public Class frmMapEditor
         ' Tile (2, 1) gives a frame at (32, 0) of size 32. The 8-pixel pen is centred on the edge,
         ' so the frame spills 4 pixels into neighbouring cells.
         BackBufferGraphic.DrawRectangle(bvPen, (bvVerticalTileNumber - 1) * cMaxAmountOfTilesToDrawVertically, (bvHorizontalTileNumber - 1) * cMaxAmountOfTilesToDrawVertically, cMaxAmountOfTilesToDrawVertically, cMaxAmountOfTilesToDrawVertically)
+        bvPen.Dispose()
 
         ' The buffer is set as Image, so it is drawn over the BackgroundImage that holds the
-        ' tiles.
+        ' tiles. The other palette shares the buffer, so its frame is taken away.
+        subClearDynamicRectangle()
         pcbStaticTiles.Image = BackBufferImage
 
         Return True
@@ -403,7 +412,9 @@ Public Class frmMapEditor
         bvPen = New Pen(bvPen.Color, 8)
 
         BackBufferGraphic.DrawRectangle(bvPen, (bvVerticalTileNumber - 1) * cMaxAmountOfTilesToDrawVertically, (bvHorizontalTileNumber - 1) * cMaxAmountOfTilesToDrawVertically, cMaxAmountOfTilesToDrawVertically, cMaxAmountOfTilesToDrawVertically)
+        bvPen.Dispose()
 
+        subClearStaticRectangle()
         pcbDynamicTiles.Image = BackBufferImage
 
         Return True

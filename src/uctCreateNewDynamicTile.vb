@@ -4,6 +4,9 @@ Option Strict On
 Public Class uctCreateNewDynamicTile
 
     Private Sub cmbSelectNewClass_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbClass.SelectedIndexChanged
+        For Each vlOldReceiver As Control In flpNewTiles.Controls.Cast(Of Control).ToList()
+            vlOldReceiver.Dispose()
+        Next
         flpNewTiles.Controls.Clear()
 
         ' Item 0 is the "Select class" string, not a clsEntityBP, so it must never reach the
