@@ -362,7 +362,9 @@ Public Class clsEntities
         End If
     End Sub
     Public Sub subLoadFloorInstances()
-        For Each bvValues As Dictionary(Of String, String) In clsData.fncLoadAllFloorInstances
+        ' Loaded in ID order, which is each slot's order from the bottom up, so every floor finds the
+        ' ones below it in place; the files themselves come in no set order.
+        For Each bvValues As Dictionary(Of String, String) In clsData.fncLoadAllFloorInstances.Cast(Of Dictionary(Of String, String)).OrderBy(Function(rValues) CInt(rValues("ID")))
             'This part is mostly to insure consistency between different sets
 
             'Check if they exist within the blueprints or allow floors 

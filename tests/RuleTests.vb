@@ -150,19 +150,23 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub DeletingTheTopFloorKeepsTheOthersInTheirNumericIDOrder()
+    Public Sub DeletingTheTopFloorOrReloadingKeepsTheFloorsInTheirNumericIDOrder()
         ClearFiles()
         Start()
         ImportSixColours()
         File.WriteAllText("Save/ID.ctr", "8")
-        For rTile = 1 To 3
-            ClickPalette(Editor.pcbStaticTiles, rTile)
+        For rFloor = 1 To 10
+            ClickPalette(Editor.pcbStaticTiles, (rFloor - 1) Mod 6 + 1)
             ClickSlot(15, 15)
         Next
 
         ClickSlot(15, 15, MouseButtons.Right)
-        Assert.Equal({"9", "10"}, clsEntities.Singleton.Map(15, 15).ListOfFloors.Select(Function(f) f.ID))
-        Assert.Equal(Color.Lime.ToArgb, ViewColour(15, 15))
+        Dim rIDs As String() = {"9", "10", "11", "12", "13", "14", "15", "16", "17"}
+        Assert.Equal(rIDs, clsEntities.Singleton.Map(15, 15).ListOfFloors.Select(Function(f) f.ID))
+        Assert.Equal(Color.Blue.ToArgb, ViewColour(15, 15))
+        ' The floor files are read in no set order, and come back in the same order.
+        Start()
+        Assert.Equal(rIDs, clsEntities.Singleton.Map(15, 15).ListOfFloors.Select(Function(f) f.ID))
     End Sub
 
     <Fact>
