@@ -335,7 +335,9 @@ Public Class clsEntities
     '--------------------Methods, Load, Instances--------------------------------
     '----------------------------------------------------------------------------
     Public Sub subLoadEntities()
-        For Each rValues As Dictionary(Of String, String) In clsData.fncLoadNonFloorEntities()
+        ' Loaded in ID order, the order they were placed in, so the entities on a floor are drawn
+        ' in that order again; the files come in no set order.
+        For Each rValues As Dictionary(Of String, String) In clsData.fncLoadNonFloorEntities().Cast(Of Dictionary(Of String, String)).OrderBy(Function(rEntity) CInt(rEntity("ID")))
             subLoadEntityToMemory(rValues)
         Next
     End Sub

@@ -170,6 +170,26 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub ReloadKeepsTheEntitiesOnAFloorInTheOrderTheyWerePlaced()
+        ClearFiles()
+        Start()
+        ImportSixColours()
+        For rGrass = 1 To 4
+            CreateGrass()
+        Next
+        ClickPalette(Editor.pcbStaticTiles, 1)
+        ClickSlot(15, 15)
+        For rGrass = 1 To 4
+            ClickPalette(Editor.pcbDynamicTiles, rGrass)
+            ClickSlot(15, 15)
+        Next
+
+        Start()
+        Dim rFloor As clsFloor = clsEntities.Singleton.Map(15, 15).TopMostFloorInstance
+        Assert.Equal({"2", "3", "4", "5"}, rFloor.PhysicalConnectionCollection.gCollection.Cast(Of clsPhysicalConnection).Select(Function(c) c.fncTheOther(rFloor).ID))
+    End Sub
+
+    <Fact>
     Public Sub EmptyPaletteCellOfASmallerTilesetSelectsNoTile()
         ClearFiles()
         Start()
