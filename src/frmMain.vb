@@ -23,8 +23,8 @@ Public Class frmMain
     ''' </summary>
     Private gFirstHorizontalTileSlotShown As Integer
     Private gFirstVerticalTileSlotShown As Integer
-    Private gVerticalNumberOfTileThatMouseIsHooveringOver As Integer
     Private gHorizontalNumberOfTileThatMouseIsHooveringOver As Integer
+    Private gVerticalNumberOfTileThatMouseIsHooveringOver As Integer
     Private gTileThatMouseIsHooveringOver As clsMapSlot
     Private gPenForNoSelectedTile As Pen = Pens.Yellow
     Private Const cGuyHorizontalOffset As Integer = 7
@@ -88,24 +88,24 @@ Public Class frmMain
 
     Private Sub pcbScreen1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pcbScreen1.MouseMove
         ' Screen slot under the cursor, with the label margin counted as 0. For example, e.Y = 3 *
-        ' cTileSize + 5 gives 3. The +1 -1 cancels out.
-        gHorizontalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.Y / cTileSize) + 1 - 1)
-        gVerticalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.X / cTileSize) + 1 - 1)
+        ' cTileSize + 5 gives 3.
+        gVerticalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.Y / cTileSize))
+        gHorizontalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.X / cTileSize))
         ' Index 0 is the label margin, not a map slot, so no slot is hovered there.
-        If gHorizontalNumberOfTileThatMouseIsHooveringOver <= 0 OrElse gVerticalNumberOfTileThatMouseIsHooveringOver <= 0 Then
+        If gVerticalNumberOfTileThatMouseIsHooveringOver <= 0 OrElse gHorizontalNumberOfTileThatMouseIsHooveringOver <= 0 Then
             gTileThatMouseIsHooveringOver = Nothing
             Exit Sub
         End If
         ' Pixel values are shifted by one tile so they are relative to the map area rather than
         ' the margin.
-        Call subDisplayMouseLocation(e.X - cTileSize, e.Y - cTileSize, gVerticalNumberOfTileThatMouseIsHooveringOver, gHorizontalNumberOfTileThatMouseIsHooveringOver)
+        Call subDisplayMouseLocation(e.X - cTileSize, e.Y - cTileSize, gHorizontalNumberOfTileThatMouseIsHooveringOver, gVerticalNumberOfTileThatMouseIsHooveringOver)
 
 
         ' The -1 removes the margin column. With the view origin at 15, screen column 1 is map
         ' slot 15.
-        gTileThatMouseIsHooveringOver = gMap(gFirstHorizontalTileSlotShown + gVerticalNumberOfTileThatMouseIsHooveringOver - 1, gFirstVerticalTileSlotShown + gHorizontalNumberOfTileThatMouseIsHooveringOver - 1)
+        gTileThatMouseIsHooveringOver = gMap(gFirstHorizontalTileSlotShown + gHorizontalNumberOfTileThatMouseIsHooveringOver - 1, gFirstVerticalTileSlotShown + gVerticalNumberOfTileThatMouseIsHooveringOver - 1)
         If gTileThatMouseIsHooveringOver IsNot Nothing Then
-            Call fncDrawRectangle(gPenForNoSelectedTile, gVerticalNumberOfTileThatMouseIsHooveringOver, gHorizontalNumberOfTileThatMouseIsHooveringOver)
+            Call fncDrawRectangle(gPenForNoSelectedTile, gHorizontalNumberOfTileThatMouseIsHooveringOver, gVerticalNumberOfTileThatMouseIsHooveringOver)
         Else
             Me.Text = "No tile selected"
 
@@ -116,7 +116,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub btnAddDay_Click(sender As Object, e As EventArgs) Handles btnAdd1Day.Click
+    Private Sub btnAdd1Day_Click(sender As Object, e As EventArgs) Handles btnAdd1Day.Click
         Call clsEntities.Singleton.subAddDaysToDate(1)
 
     End Sub
@@ -145,8 +145,8 @@ Public Class frmMain
 
         Dim Path As String = OFD.FileName
         If Path <> "" Then
-            ' subIsImage shows its own message on failure, so there is no Else here.
-            If subIsImage(Path) Then
+            ' fncIsImage shows its own message on failure, so there is no Else here.
+            If fncIsImage(Path) Then
 
                 Dim DefaultName As String = clsData.fncGetFileNameWithoutExtension(Path)
                 Dim NewName As String = InputBox("Select a name for the tilset", "Tileset name", DefaultName)
@@ -174,7 +174,7 @@ Public Class frmMain
         End If
     End Sub
 
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
+    Private Sub frmMain_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
 
         ' subInitialize must have run first, because it creates gMap and the back buffers used
         ' here.
@@ -182,7 +182,7 @@ Public Class frmMain
 
 
     End Sub
-    Private Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmMain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Select Case e.KeyCode
             Case Keys.W
                 ' Row 0 is the top map edge, so the view cannot scroll further up.
@@ -240,7 +240,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub ToolStripMenuItem4_Click(sender As Object, e As EventArgs) Handles tsmiShowMapEditor.Click
+    Private Sub tsmiShowMapEditor_Click(sender As Object, e As EventArgs) Handles tsmiShowMapEditor.Click
 
         clsUserInterface.Singleton.gMapEditorForm.Show()
 
@@ -259,9 +259,8 @@ Public Class frmMain
         gFirstVerticalTileSlotShown = 15
         gFirstHorizontalTileSlotShown = 15
 
-        ' 224 equals cGuyHorizontalOffset * cGuyWidth (7 * 32).
-        gGuyHorizontalPixelLocation = 224
-        gGuyVerticalPixelLocation = 224
+        gGuyHorizontalPixelLocation = cGuyHorizontalOffset * cGuyWidth
+        gGuyVerticalPixelLocation = cGuyVerticalOffset * cGuyHeight
 
         gGuyHorizontalTileLocation = gFirstHorizontalTileSlotShown + cGuyHorizontalOffset
         gGuyVerticalTileLocation = gFirstVerticalTileSlotShown + cGuyVerticalOffset
@@ -295,21 +294,19 @@ Public Class frmMain
         ' frame's images.
         BackBufferGraphicForBackGround.Clear(Color.Transparent)  'sets back buffer to transparent
 
-        Dim CurrentVertical As Integer
+        Dim CurrentHorizontal As Integer
 
 
-        ' CurrentVertical is added to the horizontal origin and drawn along x; CurrentHorizontal
-        ' goes to the vertical origin and y. Slots beyond 0..49 are in view when the origin is
-        ' below 0 or above 35.
-        For CurrentVertical = 0 To 14
+        ' Slots beyond 0..49 are in view when the origin is below 0 or above 35.
+        For CurrentHorizontal = 0 To 14
             'draws X one by one, inrementing variable i that tracks placement in grid
 
             'Inner loop controls Vertical position for current X position.
             ' Needs to go through every Y position for a given X
-            For CurrentHorizontal = 0 To 14 'number of vertical photos
+            For CurrentVertical = 0 To 14 'number of vertical photos
 
-                Dim CurrentTileSlot As clsMapSlot = gMap(gFirstHorizontalTileSlotShown + CurrentVertical, gFirstVerticalTileSlotShown + CurrentHorizontal)
-                Call fncDrawTileSlot(CurrentTileSlot, CurrentVertical, CurrentHorizontal)
+                Dim CurrentTileSlot As clsMapSlot = gMap(gFirstHorizontalTileSlotShown + CurrentHorizontal, gFirstVerticalTileSlotShown + CurrentVertical)
+                Call fncDrawTileSlot(CurrentTileSlot, CurrentHorizontal, CurrentVertical)
 
             Next
         Next
@@ -335,12 +332,10 @@ Public Class frmMain
     ''' </summary>
     Private Function fncDrawTileSlot(ByRef brMapSlot As clsMapSlot, ByVal bvHorizontalTile As Int32, ByVal bvVerticalTile As Int32) As Boolean
         If brMapSlot IsNot Nothing Then
-            Dim Picture123 As Image = Nothing 'The blue print sets the base image
-
             For Each CurrentFloor As clsFloor In brMapSlot.ListOfFloors 'Goes through each...
                 Dim ListOfPictures As ArrayList = CurrentFloor(clsEntities.Singleton.GetValues) ' 'Dynamic floor. Get the list of pictures that should be used
-                For Each CuppertPicture As Image In ListOfPictures 'Draws each image in the current layer
-                    Call BackBufferGraphicForBackGround.DrawImage(CuppertPicture, cTileSize + (bvHorizontalTile * cTileSize), cTileSize + (bvVerticalTile * cTileSize))
+                For Each CurrentPicture As Image In ListOfPictures 'Draws each image in the current layer
+                    Call BackBufferGraphicForBackGround.DrawImage(CurrentPicture, cTileSize + (bvHorizontalTile * cTileSize), cTileSize + (bvVerticalTile * cTileSize))
                 Next
             Next
 
@@ -352,10 +347,10 @@ Public Class frmMain
     ''' at index * cTileSize; for example, 3 gives x = 3 * cTileSize. Clearing first keeps a single
     ''' highlight on the foreground layer, which shows over the background image.
     ''' </summary>
-    Private Function fncDrawRectangle(ByVal bvPen As Pen, ByVal bvVerticalTileNumberZeroIndexed As Int32, ByVal bvHorizontalTileNumberZeroIndexed As Int32) As Boolean 'Draws the  highlight when you click
+    Private Function fncDrawRectangle(ByVal bvPen As Pen, ByVal bvHorizontalTileNumber As Int32, ByVal bvVerticalTileNumber As Int32) As Boolean 'Draws the  highlight when you click
         BackBufferGraphicForForeGround.Clear(Color.Transparent)
 
-        BackBufferGraphicForForeGround.DrawRectangle(bvPen, cTileSize + ((bvVerticalTileNumberZeroIndexed - 1) * cTileSize), cTileSize + ((bvHorizontalTileNumberZeroIndexed - 1) * cTileSize), cTileSize, cTileSize)
+        BackBufferGraphicForForeGround.DrawRectangle(bvPen, cTileSize + ((bvHorizontalTileNumber - 1) * cTileSize), cTileSize + ((bvVerticalTileNumber - 1) * cTileSize), cTileSize, cTileSize)
 
         pcbScreen1.Image = BackBufferImageForForeground
 
@@ -563,7 +558,7 @@ Public Class frmMain
         lblInsolation.Text = "Insolation: " & Format(clsEntities.Singleton.GetInsolation(clsEntities.Singleton.DateOfGame), "0.00") & " (unit: kWh/m2/day)"
     End Sub
     Public Sub subDisplaySeason()
-        lblSeason.Text = "Season: " & clsEntities.Singleton.CurrentSeason.ToString
+        lblSeason.Text = "Season: " & clsEntities.Singleton.CurrentSeason
     End Sub
     Public Sub subDisplayMouseLocation(ByVal PixelX As Integer, ByVal PixelY As Integer, ByVal TileX As Integer, ByVal TileY As Integer)
         lblMouseLocation.Text = "Mouse location in Pixels: " & PixelX & " / " & PixelY & Environment.NewLine & "Mouse location in tiles: " & TileX & " / " & TileY
@@ -637,7 +632,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Function subIsImage(ByVal bvPath As String) As Boolean
+    Private Function fncIsImage(ByVal bvPath As String) As Boolean
         Try
             ' Loads the whole file to test it. Any load failure, or a metafile that cannot be cast
             ' to Bitmap, counts as not an image.
