@@ -35,8 +35,8 @@ Public Class frmMapEditor
     ''' </summary>
     Private gDynamicTileSchema(99, 99) As clsEntityBP
 
-    Private gVerticalNumberOfTileThatMouseIsHooveringOver As Integer
     Private gHorizontalNumberOfTileThatMouseIsHooveringOver As Integer
+    Private gVerticalNumberOfTileThatMouseIsHooveringOver As Integer
 
     Private gPenForDefinedTile As Pen = Pens.Red
     Private gPenForUndefinedTile As Pen = Pens.Yellow
@@ -80,12 +80,12 @@ Public Class frmMapEditor
             If gBlueprintThatMouseIsHooveringOver IsNot _TileThatIsClicked Then
                 _TileThatIsClicked = gBlueprintThatMouseIsHooveringOver
 
-                fncDrawRectangleFollowingMouseOnStaticTiles(gPenForSelectedTile, gVerticalNumberOfTileThatMouseIsHooveringOver, gHorizontalNumberOfTileThatMouseIsHooveringOver)
+                fncDrawRectangleFollowingMouseOnStaticTiles(gPenForSelectedTile, gHorizontalNumberOfTileThatMouseIsHooveringOver, gVerticalNumberOfTileThatMouseIsHooveringOver)
 
             Else
                 _TileThatIsClicked = Nothing
 
-                fncDrawRectangleFollowingMouseOnStaticTiles(gPenForRectangleFollowingMouse, gVerticalNumberOfTileThatMouseIsHooveringOver, gHorizontalNumberOfTileThatMouseIsHooveringOver)
+                fncDrawRectangleFollowingMouseOnStaticTiles(gPenForRectangleFollowingMouse, gHorizontalNumberOfTileThatMouseIsHooveringOver, gVerticalNumberOfTileThatMouseIsHooveringOver)
 
             End If
         End If
@@ -109,12 +109,12 @@ Public Class frmMapEditor
             If gBlueprintThatMouseIsHooveringOver IsNot _TileThatIsClicked Then
                 _TileThatIsClicked = gBlueprintThatMouseIsHooveringOver
 
-                fncDrawRectangleFollowingMouseOnDynamicTiles(gPenForSelectedTile, gVerticalNumberOfTileThatMouseIsHooveringOver, gHorizontalNumberOfTileThatMouseIsHooveringOver)
+                fncDrawRectangleFollowingMouseOnDynamicTiles(gPenForSelectedTile, gHorizontalNumberOfTileThatMouseIsHooveringOver, gVerticalNumberOfTileThatMouseIsHooveringOver)
 
             Else
                 _TileThatIsClicked = Nothing
 
-                fncDrawRectangleFollowingMouseOnDynamicTiles(gPenForRectangleFollowingMouse, gVerticalNumberOfTileThatMouseIsHooveringOver, gHorizontalNumberOfTileThatMouseIsHooveringOver)
+                fncDrawRectangleFollowingMouseOnDynamicTiles(gPenForRectangleFollowingMouse, gHorizontalNumberOfTileThatMouseIsHooveringOver, gVerticalNumberOfTileThatMouseIsHooveringOver)
 
             End If
 
@@ -128,7 +128,7 @@ Public Class frmMapEditor
 #End Region
 
 #Region " Mouse event on the tile "
-    Private Sub pcbStaticTiles_MouseMoveStatic(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles pcbStaticTiles.MouseMove
+    Private Sub pcbStaticTiles_MouseMove(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles pcbStaticTiles.MouseMove
 
         ' With no selection, the hover frame on the other palette is removed, so only one palette
         ' shows a frame.
@@ -137,15 +137,15 @@ Public Class frmMapEditor
         ' Tile numbers are 1-based and 32 pixels wide. For X = 70, Floor(70 / 32) + 1 = 3. While
         ' the button is held the mouse can leave the box. Then X = -5 gives Floor(-0.16) + 1 = 0,
         ' which the check below rejects.
-        gVerticalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.X / (cMaxAmountOfTilesToDrawVertically)) + 1)
-        gHorizontalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.Y / (cMaxAmountOfTilesToDrawVertically)) + 1)
-        subDisplayMouseLocation(e.X, e.Y, gVerticalNumberOfTileThatMouseIsHooveringOver, gHorizontalNumberOfTileThatMouseIsHooveringOver)
+        gHorizontalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.X / cTileSize) + 1)
+        gVerticalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.Y / cTileSize) + 1)
+        subDisplayMouseLocation(e.X, e.Y, gHorizontalNumberOfTileThatMouseIsHooveringOver, gVerticalNumberOfTileThatMouseIsHooveringOver)
         lblMouseLocation.Refresh()
 
-        If gVerticalNumberOfTileThatMouseIsHooveringOver > 0 AndAlso gHorizontalNumberOfTileThatMouseIsHooveringOver > 0 Then
+        If gHorizontalNumberOfTileThatMouseIsHooveringOver > 0 AndAlso gVerticalNumberOfTileThatMouseIsHooveringOver > 0 Then
             ' Subtract 1 because tile numbers are 1-based and the schema is 0-based. The value
             ' from X is the first index, which matches how the draw routines fill the schema.
-            gBlueprintThatMouseIsHooveringOver = gStaticTileSchema(gVerticalNumberOfTileThatMouseIsHooveringOver - 1, gHorizontalNumberOfTileThatMouseIsHooveringOver - 1)
+            gBlueprintThatMouseIsHooveringOver = gStaticTileSchema(gHorizontalNumberOfTileThatMouseIsHooveringOver - 1, gVerticalNumberOfTileThatMouseIsHooveringOver - 1)
 
         Else
             gBlueprintThatMouseIsHooveringOver = Nothing
@@ -156,7 +156,7 @@ Public Class frmMapEditor
             ' While a tile is selected the hover frame is not redrawn, so the selection frame
             ' stays visible.
             If _TileThatIsClicked Is Nothing Then
-                fncDrawRectangleFollowingMouseOnStaticTiles(gPenForRectangleFollowingMouse, gVerticalNumberOfTileThatMouseIsHooveringOver, gHorizontalNumberOfTileThatMouseIsHooveringOver)
+                fncDrawRectangleFollowingMouseOnStaticTiles(gPenForRectangleFollowingMouse, gHorizontalNumberOfTileThatMouseIsHooveringOver, gVerticalNumberOfTileThatMouseIsHooveringOver)
 
             Else
 
@@ -189,25 +189,25 @@ Public Class frmMapEditor
         End If
 
     End Sub
-    Private Sub frmMapEditor_MouseMoveDynamic(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles pcbDynamicTiles.MouseMove
+    Private Sub pcbDynamicTiles_MouseMove(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles pcbDynamicTiles.MouseMove
 
         If _TileThatIsClicked Is Nothing Then subClearStaticRectangle()
 
-        gVerticalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.X / (cMaxAmountOfTilesToDrawVertically)) + 1)
-        gHorizontalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.Y / (cMaxAmountOfTilesToDrawVertically)) + 1)
+        gHorizontalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.X / cTileSize) + 1)
+        gVerticalNumberOfTileThatMouseIsHooveringOver = CInt(Math.Floor(e.Y / cTileSize) + 1)
 
-        Me.lblMouseLocation.Text = e.X & " / " & e.Y & System.Environment.NewLine & gVerticalNumberOfTileThatMouseIsHooveringOver & " / " & gHorizontalNumberOfTileThatMouseIsHooveringOver
+        Me.lblMouseLocation.Text = e.X & " / " & e.Y & System.Environment.NewLine & gHorizontalNumberOfTileThatMouseIsHooveringOver & " / " & gVerticalNumberOfTileThatMouseIsHooveringOver
         lblMouseLocation.Refresh()
 
-        If gVerticalNumberOfTileThatMouseIsHooveringOver > 0 AndAlso gHorizontalNumberOfTileThatMouseIsHooveringOver > 0 Then
-            gBlueprintThatMouseIsHooveringOver = gDynamicTileSchema(gVerticalNumberOfTileThatMouseIsHooveringOver - 1, gHorizontalNumberOfTileThatMouseIsHooveringOver - 1)
+        If gHorizontalNumberOfTileThatMouseIsHooveringOver > 0 AndAlso gVerticalNumberOfTileThatMouseIsHooveringOver > 0 Then
+            gBlueprintThatMouseIsHooveringOver = gDynamicTileSchema(gHorizontalNumberOfTileThatMouseIsHooveringOver - 1, gVerticalNumberOfTileThatMouseIsHooveringOver - 1)
         Else
             gBlueprintThatMouseIsHooveringOver = Nothing
         End If
 
         If gBlueprintThatMouseIsHooveringOver IsNot Nothing Then
             If _TileThatIsClicked Is Nothing Then
-                fncDrawRectangleFollowingMouseOnDynamicTiles(gPenForRectangleFollowingMouse, gVerticalNumberOfTileThatMouseIsHooveringOver, gHorizontalNumberOfTileThatMouseIsHooveringOver)
+                fncDrawRectangleFollowingMouseOnDynamicTiles(gPenForRectangleFollowingMouse, gHorizontalNumberOfTileThatMouseIsHooveringOver, gVerticalNumberOfTileThatMouseIsHooveringOver)
             Else
 
             End If
@@ -229,21 +229,21 @@ Public Class frmMapEditor
 
 #Region " Creating new blueprint "
     Private Sub tsmiViewImages_Click(sender As System.Object, e As System.EventArgs) Handles tsmiViewImages.Click
-        Dim bvfrmDynamicImages As New frmDynamicImages
-        bvfrmDynamicImages.subInitiate()
+        Dim DynamicImagesForm As New frmDynamicImages
+        DynamicImagesForm.subInitiate()
 
         ' This uses the blueprint that was under the mouse at the last move, which is the one that
         ' was right-clicked.
         For Each connection As clsBlueprintConnectionToSprite In gBlueprintThatMouseIsHooveringOver.CollectionOfSprites.List
             Dim pic As New PictureBox
             pic.Image = connection.Sprite.Image
-            pic.Width = cMaxAmountOfTilesToDrawVertically
-            pic.Height = cMaxAmountOfTilesToDrawVertically
+            pic.Width = cTileSize
+            pic.Height = cTileSize
             pic.BorderStyle = BorderStyle.FixedSingle
-            bvfrmDynamicImages.FlowLayoutPanel1.Controls.Add(pic)
+            DynamicImagesForm.FlowLayoutPanel1.Controls.Add(pic)
         Next
 
-        bvfrmDynamicImages.ShowDialog()
+        DynamicImagesForm.ShowDialog()
 
     End Sub
 
@@ -253,15 +253,15 @@ Public Class frmMapEditor
 
     Private Sub cmbTileSetName_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbTileSetName.SelectedIndexChanged
         ' The row width must be set before drawing, because wrapping to a new row depends on it.
-        gMaxAmountOfTilesToDrawHorizontally = clsEntities.Singleton.GetAmountOfHorizontalTilesInTileSet(CType(cmbTileSetName.SelectedItem, String))
+        gMaxAmountOfTilesToDrawHorizontally = clsEntities.Singleton.GetAmountOfHorizontalTilesInTileSet(gTileSetName)
         subDrawStaticTiles()
     End Sub
 
     Private gMaxAmountOfTilesToDrawHorizontally As Integer
     ''' <summary>
-    ''' This value is used as both the width and the height of a tile in pixels.
+    ''' The width and the height of a tile in pixels.
     ''' </summary>
-    Private Const cMaxAmountOfTilesToDrawVertically As Int32 = 32
+    Private Const cTileSize As Int32 = 32
 
     Private ReadOnly Property gTileSetName As String
         Get
@@ -314,15 +314,13 @@ Public Class frmMapEditor
             ' 32). With a width of 0, every item starts a new row.
             gDynamicTileSchema(PosX - 1, PosY - 1) = item
 
-            Dim bvX As Integer = (PosX - 1) * cMaxAmountOfTilesToDrawVertically
-            Dim bvY As Integer = (PosY - 1) * cMaxAmountOfTilesToDrawVertically
+            Dim PixelX As Integer = (PosX - 1) * cTileSize
+            Dim PixelY As Integer = (PosY - 1) * cTileSize
 
-            Dim bvbmp As System.Drawing.Bitmap = Nothing
-
-            bvbmp = item.GetStaticSprite.Image
-            Dim gTempGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Me.pcbDynamicTiles.BackgroundImage)
-            gTempGraphics.DrawImage(bvbmp, bvX, bvY)
-            gTempGraphics.Dispose()
+            Dim TileImage As System.Drawing.Bitmap = item.GetStaticSprite.Image
+            Dim TileGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Me.pcbDynamicTiles.BackgroundImage)
+            TileGraphics.DrawImage(TileImage, PixelX, PixelY)
+            TileGraphics.Dispose()
         Next
 
         pcbDynamicTiles.Refresh()
@@ -339,7 +337,7 @@ Public Class frmMapEditor
 
         If gTileSetName Is Nothing Then Exit Sub
 
-        For Each item As clsEntityBP In clsEntities.Singleton.Collection_StaticEntityBP(gTileSetName.ToString).Values
+        For Each item As clsEntityBP In clsEntities.Singleton.Collection_StaticEntityBP(gTileSetName).Values
             PosX += 1
 
             ' If we are in a new row then reset PosX
@@ -350,14 +348,14 @@ Public Class frmMapEditor
 
             gStaticTileSchema(PosX - 1, PosY - 1) = item
 
-            Dim bvX As Integer = (PosX - 1) * cMaxAmountOfTilesToDrawVertically
-            Dim bvY As Integer = (PosY - 1) * cMaxAmountOfTilesToDrawVertically
+            Dim PixelX As Integer = (PosX - 1) * cTileSize
+            Dim PixelY As Integer = (PosY - 1) * cTileSize
 
-            Dim bvbmp As System.Drawing.Bitmap = Nothing
+            Dim TileImage As System.Drawing.Bitmap = Nothing
 
             If cmbShowSeason.Items.Count > 0 Then
                 If cmbShowSeason.SelectedIndex = 0 Then
-                    bvbmp = item.GetStaticSprite.Image
+                    TileImage = item.GetStaticSprite.Image
                 ElseIf cmbShowSeason.SelectedIndex = 1 Then
                     Stop
                 ElseIf cmbShowSeason.SelectedIndex = 2 Then
@@ -367,29 +365,27 @@ Public Class frmMapEditor
                 End If
             End If
 
-            If bvbmp Is Nothing Then
+            If TileImage Is Nothing Then
                 ' Falls back to the empty sprite when no image was chosen.
-                bvbmp = clsCollectionOfBlueprintConnectionsToSprites.GetEmptySprite.Image
+                TileImage = clsCollectionOfBlueprintConnectionsToSprites.GetEmptySprite.Image
             End If
 
-            Dim gTempGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Me.pcbStaticTiles.BackgroundImage)
-            gTempGraphics.DrawImage(bvbmp, bvX, bvY)
-            gTempGraphics.Dispose()
+            Dim TileGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Me.pcbStaticTiles.BackgroundImage)
+            TileGraphics.DrawImage(TileImage, PixelX, PixelY)
+            TileGraphics.Dispose()
 
-            Dim gPen As Pen = gPenForUndefinedTile
-            Dim gOffset As Int32 = -1
-            Dim gTempGraphics2 As System.Drawing.Graphics = Graphics.FromImage(Me.pcbStaticTiles.BackgroundImage)
+            Dim FrameGraphics As System.Drawing.Graphics = Graphics.FromImage(Me.pcbStaticTiles.BackgroundImage)
             ' The size is 32 - 1 = 31 because DrawRectangle covers width + 1 pixels. This keeps
             ' the 1-pixel outline inside its own 32-pixel cell.
-            gTempGraphics2.DrawRectangle(gPen, (PosX - 1) * cMaxAmountOfTilesToDrawVertically, (PosY - 1) * cMaxAmountOfTilesToDrawVertically, cMaxAmountOfTilesToDrawVertically + gOffset, cMaxAmountOfTilesToDrawVertically + gOffset)
-            gTempGraphics2.Dispose()
+            FrameGraphics.DrawRectangle(gPenForUndefinedTile, PixelX, PixelY, cTileSize - 1, cTileSize - 1)
+            FrameGraphics.Dispose()
 
         Next
 
         pcbStaticTiles.Refresh()
     End Sub
 
-    Private Function fncDrawRectangleFollowingMouseOnStaticTiles(ByVal bvPen As Pen, ByVal bvVerticalTileNumber As Integer, ByVal bvHorizontalTileNumber As Integer) As Boolean
+    Private Function fncDrawRectangleFollowingMouseOnStaticTiles(ByVal bvPen As Pen, ByVal bvHorizontalTileNumber As Integer, ByVal bvVerticalTileNumber As Integer) As Boolean
         BackBufferGraphic.Clear(Color.Transparent)
         ' A new 8-pixel pen is built from the colour only, so the shared Pens objects, which
         ' cannot be altered, are left untouched.
@@ -397,7 +393,7 @@ Public Class frmMapEditor
 
         ' Tile (2, 1) gives a frame at (32, 0) of size 32. The 8-pixel pen is centred on the edge,
         ' so the frame spills 4 pixels into neighbouring cells.
-        BackBufferGraphic.DrawRectangle(bvPen, (bvVerticalTileNumber - 1) * cMaxAmountOfTilesToDrawVertically, (bvHorizontalTileNumber - 1) * cMaxAmountOfTilesToDrawVertically, cMaxAmountOfTilesToDrawVertically, cMaxAmountOfTilesToDrawVertically)
+        BackBufferGraphic.DrawRectangle(bvPen, (bvHorizontalTileNumber - 1) * cTileSize, (bvVerticalTileNumber - 1) * cTileSize, cTileSize, cTileSize)
         bvPen.Dispose()
 
         ' The buffer is set as Image, so it is drawn over the BackgroundImage that holds the
@@ -407,11 +403,11 @@ Public Class frmMapEditor
 
         Return True
     End Function
-    Private Function fncDrawRectangleFollowingMouseOnDynamicTiles(ByVal bvPen As Pen, ByVal bvVerticalTileNumber As Integer, ByVal bvHorizontalTileNumber As Integer) As Boolean
+    Private Function fncDrawRectangleFollowingMouseOnDynamicTiles(ByVal bvPen As Pen, ByVal bvHorizontalTileNumber As Integer, ByVal bvVerticalTileNumber As Integer) As Boolean
         BackBufferGraphic.Clear(Color.Transparent)
         bvPen = New Pen(bvPen.Color, 8)
 
-        BackBufferGraphic.DrawRectangle(bvPen, (bvVerticalTileNumber - 1) * cMaxAmountOfTilesToDrawVertically, (bvHorizontalTileNumber - 1) * cMaxAmountOfTilesToDrawVertically, cMaxAmountOfTilesToDrawVertically, cMaxAmountOfTilesToDrawVertically)
+        BackBufferGraphic.DrawRectangle(bvPen, (bvHorizontalTileNumber - 1) * cTileSize, (bvVerticalTileNumber - 1) * cTileSize, cTileSize, cTileSize)
         bvPen.Dispose()
 
         subClearStaticRectangle()
@@ -447,13 +443,13 @@ Public Class frmMapEditor
     ''' back. Copy and Move are both offered, and a beep follows when the target chose Copy.
     ''' </summary>
     Private Sub subDoDragDrop()
-        Dim bmv As New DataObject()
+        Dim DragData As New DataObject()
 
-        bmv.SetData(clsEntityBP.AsString, gBlueprintThatMouseIsHooveringOver)
+        DragData.SetData(clsEntityBP.AsString, gBlueprintThatMouseIsHooveringOver)
 
-        Dim dde As DragDropEffects = pcbStaticTiles.DoDragDrop(bmv, DragDropEffects.Copy Or DragDropEffects.Move)
+        Dim DropEffect As DragDropEffects = pcbStaticTiles.DoDragDrop(DragData, DragDropEffects.Copy Or DragDropEffects.Move)
 
-        If dde = DragDropEffects.Copy Then
+        If DropEffect = DragDropEffects.Copy Then
             Beep()
         End If
     End Sub
