@@ -135,8 +135,6 @@ Public Class clsData
 
         Dim lvContent() = System.IO.File.ReadAllLines(bvFullPath, msEncoding)
 
-        Dim lvImageCount As Integer = 0
-
         For Each lvLine In lvContent
             lvIndexOfDelimiter = lvLine.IndexOf("=")
             lvKey = lvLine.Substring(0, lvIndexOfDelimiter)
@@ -257,8 +255,7 @@ Public Class clsData
         Dim lvFileInfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(bvPath)
         Dim lvExtension As String = lvFileInfo.Extension
         ' Only the last extension is removed, so "a.b.png" gives "a.b".
-        Dim lvFileName As String = lvFileInfo.Name.Remove(lvFileInfo.Name.Length - lvExtension.Length)
-        Return lvFileName
+        Return lvFileInfo.Name.Remove(lvFileInfo.Name.Length - lvExtension.Length)
     End Function
 
     Public Shared Sub subImportNewTiles(bvPath As String, bvNewTilesetName As String)
@@ -286,19 +283,18 @@ Public Class clsData
         Dim lvSchema As String = ""
         Dim lvIDcounter As Integer = 0
 
-        ' Despite the names, the outer x walks rows and the inner y walks columns; y is passed as
-        ' left and x as top. IDs run row by row from 1, so a 96x64 image gives 3 columns and 2
-        ' rows, and ID 4 sits at left 0, top 32.
-        For x = 0 To lvIntY - 1
-            For y = 0 To lvIntX - 1
+        ' IDs run row by row from 1, so a 96x64 image gives 3 columns and 2 rows, and ID 4 sits at
+        ' left 0, top 32.
+        For y = 0 To lvIntY - 1
+            For x = 0 To lvIntX - 1
                 lvIDcounter += 1
-                lvSchema = lvSchema & fncCreateSchemaLine(lvIDcounter.ToString, y, x, Nothing) & Environment.NewLine
+                lvSchema = lvSchema & fncCreateSchemaLine(lvIDcounter.ToString, x, y, Nothing) & Environment.NewLine
 
                 Dim lvCollection As New ArrayList
                 lvCollection.Add(New clsKeyValuePair(bvNewTilesetName, lvIDcounter.ToString))
                 ' Each tile gets its own blueprint file classified "Floor", with one image entry
                 ' pointing at this tileset and tile ID.
-                subSaveStaticEntityBPToFile(lvIDcounter.ToString, "Floor", lvCollection, bvNewTilesetName)
+                fncSaveStaticEntityBPToFile(lvIDcounter.ToString, "Floor", lvCollection, bvNewTilesetName)
 
             Next
         Next
@@ -332,7 +328,6 @@ Public Class clsData
             My.Computer.FileSystem.WriteAllText(lvFilePath, lvCreateNewFile, False, msEncoding)
         End If
 
-        lvCreateNewFile = ""
         lvContent = System.IO.File.ReadAllLines(lvFilePath)
         For Each lvLine In lvContent
             lvIndexOfDelimiter = lvLine.IndexOf(FileRelatedValues.cDelimiter)
@@ -341,7 +336,6 @@ Public Class clsData
             ' The string key and value are converted implicitly to Integer and Single. A
             ' non-numeric entry or a repeated month throws.
             lvReturnDic.Add(lvKey, lvValue)
-            lvCreateNewFile = lvCreateNewFile & lvLine
         Next
 
         '-------
@@ -378,8 +372,7 @@ Public Class clsData
         Dim lvTempFilepath As String = My.Application.Info.DirectoryPath & "\" & cBlueprintsStaticTiles & "\" & bvTileSetName & "\" & bvTileSetName & cNHT_Extension
         ' The file is written by subImportNewTiles. A missing file throws, and the text is
         ' converted implicitly to Integer on return.
-        Dim lvAmountOfHorizontalTiles As String = My.Computer.FileSystem.ReadAllText(lvTempFilepath, msEncoding)
-        Return lvAmountOfHorizontalTiles
+        Return My.Computer.FileSystem.ReadAllText(lvTempFilepath, msEncoding)
     End Function
 
     Public Shared Function fnSaveFloorInstance(ByRef brKeyValuePair As ArrayList) As Boolean
@@ -388,8 +381,6 @@ Public Class clsData
         ' The first element's Value becomes the file name. Every element must be a clsKeyValuePair
         ' or the loop's cast throws.
         Dim lvName As String = CType(brKeyValuePair(0), clsKeyValuePair).Value
-
-        Dim lvUnnamed = ""
         For Each lvPair As clsKeyValuePair In brKeyValuePair
             lvContent = lvContent & lvPair.Key & "=" & lvPair.Value & Environment.NewLine
         Next
@@ -402,8 +393,6 @@ Public Class clsData
 
         Dim lvContent As String = ""
         Dim lvName As String = CType(brKeyValuePair(0), clsKeyValuePair).Value
-
-        Dim lvUnnamed = ""
         For Each lvPair As Object In brKeyValuePair
             If TypeOf lvPair Is clsKeyValuePair Then
                 Dim lvKVP = CType(lvPair, clsKeyValuePair)
@@ -459,19 +448,19 @@ Public Class clsData
         Return True
     End Function
 
-    Public Shared Function subSaveDynamicEntityBPToFile(bvEntityBP As clsEntityBP) As String
+    Public Shared Function fncSaveDynamicEntityBPToFile(bvEntityBP As clsEntityBP) As String
         ' Produces names such as "00042_DynamicBP.bpt" for ID 42. The ID must convert to an
         ' Integer.
         Dim lvFullPathOfBlueprint As String = My.Application.Info.DirectoryPath & "\Blueprints\DynamicTiles\" & Format(CInt(bvEntityBP.ID), cIDStyle) & "_DynamicBP.bpt"
-        Return subSaveStaticOrDynamicEntityBPToFile(bvEntityBP.ClassNameClean, bvEntityBP, lvFullPathOfBlueprint)
+        Return fncSaveStaticOrDynamicEntityBPToFile(bvEntityBP.ClassNameClean, bvEntityBP, lvFullPathOfBlueprint)
     End Function
 
-    Public Shared Function subSaveStaticEntityBPToFile(ByVal bvClassification As String, ByVal bvEntityBP As clsEntityBP, ByVal bvTileSetName As String) As String
+    Public Shared Function fncSaveStaticEntityBPToFile(ByVal bvClassification As String, ByVal bvEntityBP As clsEntityBP, ByVal bvTileSetName As String) As String
         Dim lvFullPathOfBlueprint As String = My.Application.Info.DirectoryPath & "\Blueprints\StaticTiles\" & bvTileSetName & "\" & Format(CInt(bvEntityBP.ID), cIDStyle) & "_" & bvTileSetName & cBlueprintFileExtension
-        Return subSaveStaticOrDynamicEntityBPToFile(bvClassification, bvEntityBP, lvFullPathOfBlueprint)
+        Return fncSaveStaticOrDynamicEntityBPToFile(bvClassification, bvEntityBP, lvFullPathOfBlueprint)
     End Function
 
-    Public Shared Function subSaveStaticOrDynamicEntityBPToFile(ByVal bvClassification As String, ByVal bvEntityBP As clsEntityBP, ByVal bvFullPathOfBlueprint As String) As String
+    Public Shared Function fncSaveStaticOrDynamicEntityBPToFile(ByVal bvClassification As String, ByVal bvEntityBP As clsEntityBP, ByVal bvFullPathOfBlueprint As String) As String
         Dim lvContent As String
 
         lvContent = fncWriteStartOfBlueprintFileContent(bvEntityBP.ID, bvEntityBP.Name, bvClassification)
@@ -491,13 +480,13 @@ Public Class clsData
     ''' Key = Tileset name
     ''' Value = ID+ of Key (e.g "1")
     ''' </summary>
-    Public Shared Function subSaveStaticEntityBPToFile(ByVal bvID As String, ByVal bvClassification As String, ByVal bvFilenamesAndIDs As ArrayList, ByVal bvTileSetName As String) As String
+    Public Shared Function fncSaveStaticEntityBPToFile(ByVal bvID As String, ByVal bvClassification As String, ByVal bvFilenamesAndIDs As ArrayList, ByVal bvTileSetName As String) As String
 
         Dim lvFullPathOfBlueprint As String = My.Application.Info.DirectoryPath & "\Blueprints\StaticTiles\" & bvTileSetName & "\" & Format(CInt(bvID), cIDStyle) & "_" & bvTileSetName & cBlueprintFileExtension
-        Return subSaveStaticOrDynamicEntityBPToFile(bvID, bvClassification, bvFilenamesAndIDs, lvFullPathOfBlueprint)
+        Return fncSaveStaticOrDynamicEntityBPToFile(bvID, bvClassification, bvFilenamesAndIDs, lvFullPathOfBlueprint)
     End Function
 
-    Public Shared Function subSaveStaticOrDynamicEntityBPToFile(ByVal bvID As String, ByVal bvClassification As String, ByVal bvFilenamesAndIDs As ArrayList, ByVal bvFullPathOfBlueprint As String) As String
+    Public Shared Function fncSaveStaticOrDynamicEntityBPToFile(ByVal bvID As String, ByVal bvClassification As String, ByVal bvFilenamesAndIDs As ArrayList, ByVal bvFullPathOfBlueprint As String) As String
 
         Dim lvContent As String = fncWriteStartOfBlueprintFileContent(bvID, Nothing, bvClassification)
 
@@ -539,8 +528,7 @@ Public Class clsData
     Public Shared Function fncWriteStartOfBlueprintFileContent(ByVal bvID As String, ByVal bvName As String, ByVal bvClassification As String) As String
         ' Always writes IsPassable=1 and ends without a newline, which callers add before the
         ' image lines. A Nothing name is written as an empty value.
-        Dim lvContent As String = FileValues.ID & "=" & bvID & Environment.NewLine & FileValues.Classification & "=" & bvClassification & Environment.NewLine & FileValues.BlueprintName & "=" & bvName & Environment.NewLine & FileValues.IsPassable & "=1"
-        Return lvContent
+        Return FileValues.ID & "=" & bvID & Environment.NewLine & FileValues.Classification & "=" & bvClassification & Environment.NewLine & FileValues.BlueprintName & "=" & bvName & Environment.NewLine & FileValues.IsPassable & "=1"
     End Function
 
     Public Shared Function fncWriteImageIDForBlueprintFileContent(ByVal bvSpriteCollection As clsCollectionOfBlueprintConnectionsToSprites) As String

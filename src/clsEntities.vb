@@ -48,12 +48,12 @@ Public Class clsEntities
             Return _DateOfGame
         End Get
     End Property
-    Default Public ReadOnly Property GetInsolation(bvData As Date) As Single
+    Default Public ReadOnly Property GetInsolation(bvDate As Date) As Single
         Get
-            Dim rDay As Integer = bvData.Day
+            Dim rDay As Integer = bvDate.Day
             ' _Insolation must hold keys 1 to 12, or this throws. It is loaded last in
             ' subInitiate, so it stays Nothing until then.
-            Dim rMonthsInsolation As Single = _Insolation(bvData.Month)
+            Dim rMonthsInsolation As Single = _Insolation(bvDate.Month)
             Dim rNextMonthsInsolation As Single
 
             ' Interpolates linearly between monthly values, taken to sit at day 15. From day 15 on
@@ -61,31 +61,29 @@ Public Class clsEntities
             ' = 12. Day 15 returns the month's own value.
             If rDay >= 15 Then
                 ' December wraps to January, and January wraps back to December below.
-                If bvData.Month = 12 Then
+                If bvDate.Month = 12 Then
                     rNextMonthsInsolation = _Insolation(1)
                 Else
-                    rNextMonthsInsolation = _Insolation(bvData.Month + 1)
+                    rNextMonthsInsolation = _Insolation(bvDate.Month + 1)
                 End If
                 Dim rDifference As Single = rNextMonthsInsolation - rMonthsInsolation
 
                 Dim rOnePerDay As Single = rDifference / 30  '----30 days in a month
                 Dim rAddition As Single = (rDay - 15) * rOnePerDay
-                Dim rReturn As Single = rMonthsInsolation + rAddition
-                Return rReturn
+                Return rMonthsInsolation + rAddition
             Else
                 ' Before day 15, (rDay - 15) is negative, so subtracting it moves toward the
                 ' previous month: value 10, previous month 4, day 5 gives 10 - (-10)*(-6/30) = 8.
-                If bvData.Month = 1 Then
+                If bvDate.Month = 1 Then
                     rNextMonthsInsolation = _Insolation(12)
                 Else
-                    rNextMonthsInsolation = _Insolation(bvData.Month - 1)
+                    rNextMonthsInsolation = _Insolation(bvDate.Month - 1)
                 End If
                 Dim rDifference As Single = rNextMonthsInsolation - rMonthsInsolation
 
                 Dim rOnePerDay As Single = rDifference / 30  '----30 days in a month
                 Dim rSubtract As Single = (rDay - 15) * rOnePerDay
-                Dim rReturn As Single = rMonthsInsolation - rSubtract
-                Return rReturn
+                Return rMonthsInsolation - rSubtract
             End If
         End Get
     End Property
@@ -366,24 +364,24 @@ Public Class clsEntities
     Public Sub subLoadFloorInstances()
         ' Loaded in ID order, which is each slot's order from the bottom up, so every floor finds the
         ' ones below it in place; the files themselves come in no set order.
-        For Each bvValues As Dictionary(Of String, String) In clsData.fncLoadAllFloorInstances.Cast(Of Dictionary(Of String, String)).OrderBy(Function(rValues) CInt(rValues("ID")))
+        For Each rValues As Dictionary(Of String, String) In clsData.fncLoadAllFloorInstances.Cast(Of Dictionary(Of String, String)).OrderBy(Function(rFloor) CInt(rFloor("ID")))
             'This part is mostly to insure consistency between different sets
 
             'Check if they exist within the blueprints or allow floors 
             Dim rFloorBP As clsFloorBP
-            Dim rBPTypeOrTileSet As String = bvValues("BlueprintsTypeOrTileSetName")
+            Dim rBPTypeOrTileSet As String = rValues("BlueprintsTypeOrTileSetName")
             If rBPTypeOrTileSet = "Dynamic" Then
-                rFloorBP = GetDynamicEntityBP(bvValues("BlueprintID"))
+                rFloorBP = GetDynamicEntityBP(rValues("BlueprintID"))
             Else
-                rFloorBP = GetStaticEntityBP(rBPTypeOrTileSet, bvValues("BlueprintID"))
+                rFloorBP = GetStaticEntityBP(rBPTypeOrTileSet, rValues("BlueprintID"))
             End If
 
             If rFloorBP IsNot Nothing Then
-                Dim rMapSlot As clsMapSlot = Map(bvValues("MapSlotX"), bvValues("MapSlotY"))
-                Dim rNewFloor As clsFloor = clsFloor.fncCreateNewBasedOnLoadedFileValues(bvValues, rFloorBP, rMapSlot)
+                Dim rMapSlot As clsMapSlot = Map(rValues("MapSlotX"), rValues("MapSlotY"))
+                Dim rNewFloor As clsFloor = clsFloor.fncCreateNewBasedOnLoadedFileValues(rValues, rFloorBP, rMapSlot)
                 subAddEntityToCollection(rNewFloor, True)
             Else
-                MsgBox("FloorBP with ID " & bvValues("BlueprintID") & " not found. Floor not loaded.")
+                MsgBox("FloorBP with ID " & rValues("BlueprintID") & " not found. Floor not loaded.")
             End If
         Next
     End Sub
@@ -429,7 +427,7 @@ Public Class clsEntities
         Next
         ' The saved content is read back and loaded through the same path as file loading, so the
         ' copy in memory matches what was written.
-        Dim rEntityBPValues As String = clsData.subSaveDynamicEntityBPToFile(rNewBlueprint)
+        Dim rEntityBPValues As String = clsData.fncSaveDynamicEntityBPToFile(rNewBlueprint)
         Dim rBlueprintContent As Dictionary(Of String, String) = clsData.fncLoadBlueprintsFromFile(rEntityBPValues)
         subLoadStaticOrDynamicEntityBPToMemory(rBlueprintContent, False)
     End Sub
@@ -515,7 +513,7 @@ Public Class clsEntities
     Public Function fncGetNewEntityBP(bvClassifications As String) As clsEntityBP
         ' Throws for an unregistered classification. The type needs a parameterless constructor
         ' for Activator.
-        Dim rClass As Type = (EntityBPClassifications(bvClassifications))
+        Dim rClass As Type = EntityBPClassifications(bvClassifications)
         Return Activator.CreateInstance(rClass)
     End Function
     Private Function fncGetNewEntity(bvInstanceName As String) As clsEntity
