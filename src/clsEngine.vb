@@ -60,14 +60,14 @@ Public Class clsEngine
     Private giTicks As Integer
     Public gAmountOfDaysToAdd As Integer
     Private Sub subAddTick()
-        Static iMonthOfYear As Integer = 0
-        Dim iCurrentMonthOfYear As Integer
-        ' Holds the wall-clock second, so giTicks counts ticks per second; when the second changes
-        ' the count is shown and restarted at 1, counting this tick.
-        iCurrentMonthOfYear = Now.Second
+        Static iLastSecond As Integer = 0
+        Dim iCurrentSecond As Integer
+        ' giTicks counts ticks per second; when the second changes the count is shown and restarted
+        ' at 1, counting this tick.
+        iCurrentSecond = Now.Second
 
-        If iMonthOfYear <> iCurrentMonthOfYear Then
-            iMonthOfYear = iCurrentMonthOfYear
+        If iLastSecond <> iCurrentSecond Then
+            iLastSecond = iCurrentSecond
             clsUserInterface.Singleton.gMainForm.subDisplayFrameRate(giTicks)
             giTicks = 1
             Return

@@ -136,7 +136,6 @@ Public MustInherit Class clsEntity
     ''' </summary>
     Protected Function fncGetContentOfConnectionsForFile() As ArrayList
         Dim rReturnValues As New ArrayList
-        Dim mConnectionsKeyTheirId As New ArrayList
 
         For Each mPhysicalConnection As clsPhysicalConnection In PhysicalConnectionCollection.gCollection
             rReturnValues.Add(mPhysicalConnection)

@@ -60,7 +60,7 @@ Public Class clsMapSlot
             Return
         End If
         If rTopMostFloor.PhysicalConnectionCollection IsNot Nothing AndAlso rTopMostFloor.PhysicalConnectionCollection.gCollection.Count > 0 Then
-            rTopMostFloor.PhysicalConnectionCollection.fncDeleteAllConnectedEntitiesOnFloor(rTopMostFloor)
+            rTopMostFloor.PhysicalConnectionCollection.subDeleteAllConnectedEntitiesOnFloor(rTopMostFloor)
         Else
             rTopMostFloor.fncDelete()
         End If

@@ -106,7 +106,7 @@ Public Class clsPhysicalConnectionCollection
         ' Clearing prevents this list from creating the same connections again.
         bvQuedConnectionList.Clear()
     End Sub
-    Public Sub fncDeleteAllConnectedEntitiesOnFloor(bvFloor As clsFloor)
+    Public Sub subDeleteAllConnectedEntitiesOnFloor(bvFloor As clsFloor)
         If gCollection Is Nothing Then
             Return
         End If

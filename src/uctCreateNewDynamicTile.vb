@@ -3,7 +3,7 @@ Option Strict On
 
 Public Class uctCreateNewDynamicTile
 
-    Private Sub cmbSelectNewClass_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbClass.SelectedIndexChanged
+    Private Sub cmbClass_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbClass.SelectedIndexChanged
         For Each vlOldReceiver As Control In flpNewTiles.Controls.Cast(Of Control).ToList()
             vlOldReceiver.Dispose()
         Next
@@ -35,7 +35,7 @@ Public Class uctCreateNewDynamicTile
         Button1.Enabled = True
         ' Each entry becomes one slot, with the key as its tooltip and the value as its state
         ' tags.
-        For Each PictureBoxInfoItem As KeyValuePair(Of String, clsSpriteTags) In NewEntityBP.fncGetAllPossibleStates
+        For Each PictureBoxInfoItem As KeyValuePair(Of String, clsSpriteTags) In vlAllPossibleStates
             Dim vlStaticBlueprintReceiverForDynamicBlueprintCreation As New uctStaticBlueprintReceiverForDynamicBlueprintCreation
             vlStaticBlueprintReceiverForDynamicBlueprintCreation.subInitiate(PictureBoxInfoItem.Value, PictureBoxInfoItem.Key)
             AddHandler vlStaticBlueprintReceiverForDynamicBlueprintCreation.PictureChanged, AddressOf Me.subDisplayAmountSpritesSelected

@@ -20,8 +20,8 @@ Public Class uctStaticBlueprintReceiverForDynamicBlueprintCreation
 
     Public Event PictureChanged()
 
-    Private Sub Label1_DragEnter(ByVal sender As Object,
-                                 ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
+    Private Sub uctStaticBlueprintReceiverForDynamicBlueprintCreation_DragEnter(ByVal sender As Object,
+                                                                                ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         ' Only data stored under the clsEntityBP.AsString format is accepted, so DragDrop fires
         ' only for that payload.
         If e.Data.GetDataPresent(clsEntityBP.AsString) Then
@@ -31,8 +31,8 @@ Public Class uctStaticBlueprintReceiverForDynamicBlueprintCreation
         End If
     End Sub
 
-    Private Sub pcbNewTile1DragDrop(ByVal sender As Object,
-                                    ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
+    Private Sub uctStaticBlueprintReceiverForDynamicBlueprintCreation_DragDrop(ByVal sender As Object,
+                                                                               ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         ' The cast assumes that payload is a clsEntityBP.
         Dim vlEntityBP As clsEntityBP = DirectCast(e.Data.GetData(clsEntityBP.AsString), clsEntityBP)
         subSetNewImage(vlEntityBP)
@@ -43,8 +43,8 @@ Public Class uctStaticBlueprintReceiverForDynamicBlueprintCreation
 
     Sub subInitiate(ByVal bvSpriteTags As clsSpriteTags, ByVal bvToolTip As String)
         Me.BorderStyle = BorderStyle.Fixed3D
-        Me.Width = 32
-        Me.Height = 32
+        Me.Width = clsData.cTileWidthInPixels
+        Me.Height = clsData.cTileHightInPixels
         Me.AllowDrop = True
         Me.Index = 0
         Me.gTileStates = bvSpriteTags
@@ -57,7 +57,7 @@ Public Class uctStaticBlueprintReceiverForDynamicBlueprintCreation
         _EntityBP = bvEntityBP
         ' Image is set before PictureChanged is raised, so listeners that count filled slots
         ' already see the new image.
-        Me.Image = CType(_EntityBP.GetStaticSprite.Image, Drawing.Image)
+        Me.Image = _EntityBP.GetStaticSprite.Image
 
         RaiseEvent PictureChanged()
     End Sub
